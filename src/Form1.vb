@@ -47,8 +47,8 @@ Public Class Form1
 
         ListBox1.BeginUpdate()
         For i As Integer = 1 To dropfilenum
-            If data(i - 1).IndexOf(binext) >= 0 Then
-                If ((data(i - 1).IndexOf(cmsm) >= 0) OrElse (data(i - 1).IndexOf(cfld) >= 0)) Then
+            If Path.GetFileName(data(i - 1)).IndexOf(binext) >= 0 Then
+                If ((Path.GetFileName(data(i - 1)).IndexOf(cmsm) >= 0) OrElse (Path.GetFileName(data(i - 1)).IndexOf(cfld) >= 0)) Then
                     index = ListBox1.FindStringExact(data(i - 1))
                     ' A path already in the list is not added twice.
                     If index = -1 Then
@@ -97,8 +97,8 @@ Public Class Form1
         ListBox2.Items.Clear()
         Label4.Text = "0" + "/" + ListBox1.Items.Count.ToString
         For i As Integer = 0 To ListBox1.Items.Count - 1
-            ' Every "bin" anywhere in the path is replaced, not only the extension.
-            assytext = ListBox1.Items(i).Replace(binext, csvext)
+            ' Only the file name's "bin" is replaced, so the CSV goes beside its source.
+            assytext = Path.Combine(Path.GetDirectoryName(ListBox1.Items(i)), Path.GetFileName(ListBox1.Items(i)).Replace(binext, csvext))
             ListBox2.Items.Insert(i, assytext)
         Next i
         check_renew = 1
@@ -146,10 +146,10 @@ Public Class Form1
             ProgressBar1.Value = i + 1
 
             ' "msm" is checked first, so a name containing both uses the msm size.
-            If csvfile.IndexOf("msm") >= 0 Then
+            If Path.GetFileName(csvfile).IndexOf("msm") >= 0 Then
                 imax = imaxmsm
                 jmax = jmaxmsm
-            ElseIf csvfile.IndexOf("fld") >= 0 Then
+            ElseIf Path.GetFileName(csvfile).IndexOf("fld") >= 0 Then
                 imax = imaxfld
                 jmax = jmaxfld
             Else : Exit Sub

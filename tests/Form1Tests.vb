@@ -4,7 +4,8 @@ Public Class Form1Tests
     Implements IDisposable
 
     Private ReadOnly form As New Form1()
-    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+    ' The folder's name holds "bin" and "msm", which only the file names are to be read for.
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "bin_msm_" & Guid.NewGuid().ToString("N"))
 
     Public Sub New()
         form.Show()
@@ -108,10 +109,10 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Refresh_ListsCsvNamesInTheSortedOrder()
-        Drop("x/c_msm.bin", "x/a_fld.bin", "x/b_msm.bin")
+        Drop("bin/c_msm.bin", "bin/a_fld.bin", "bin/b_msm.bin")
         form.Button2.PerformClick()
-        Assert.Equal({"x/a_fld.bin", "x/b_msm.bin", "x/c_msm.bin"}, Items(form.ListBox1))
-        Assert.Equal({"x/a_fld.csv", "x/b_msm.csv", "x/c_msm.csv"}, Items(form.ListBox2))
+        Assert.Equal({"bin/a_fld.bin", "bin/b_msm.bin", "bin/c_msm.bin"}, Items(form.ListBox1))
+        Assert.Equal({"bin/a_fld.csv", "bin/b_msm.csv", "bin/c_msm.csv"}, Items(form.ListBox2))
         Assert.Equal("0/3", form.Label4.Text)
     End Sub
 
