@@ -26,7 +26,6 @@ Public Class Form1
     Handles ListBox1.DragDrop
 
         Dim index As Integer
-        Dim fileNames() As String
         Dim dropfilenum As Integer
         ' 変数dataにドロップされたデータを格納
         Dim data As String() = CType(e.Data.GetData(
@@ -37,13 +36,6 @@ Public Class Form1
         Label4.Text = "/"
 
         dropfilenum = data.Length
-
-        ReDim fileNames(ListBox1.Items.Count - 1)
-        Dim count = ListBox1.Items.Count
-        For i As Integer = 0 To ListBox1.Items.Count - 1
-            fileNames(i) = CType(ListBox1.Items(i),
-        String)
-        Next
 
         ListBox1.BeginUpdate()
         For i As Integer = 1 To dropfilenum
@@ -178,7 +170,6 @@ Public Class Form1
 
     Private Sub convert_csv(ByVal binfile As String)
 
-        Dim vbButton As MessageBoxButtons = MessageBoxButtons.OKCancel
         ReDim map(imax - 1, jmax - 1)
         Dim bytes() As Byte
         Dim tmp As Single
@@ -231,8 +222,6 @@ Public Class Form1
     Private Function ReverseBytes(ByVal inArray() As Byte) As Byte()
         Dim highOrderByte As Byte
         Dim lowOrderByte As Byte
-        Dim byte_length As Integer = 0
-        byte_length = inArray.Length - 1
         highOrderByte = inArray(0)
         inArray(0) = inArray(3)
         inArray(3) = highOrderByte
