@@ -138,10 +138,10 @@ Public Class Form1
             ProgressBar1.Value = i + 1
 
             ' "msm" is checked first, so a name containing both uses the msm size.
-            If Path.GetFileName(csvfile).IndexOf("msm") >= 0 Then
+            If Path.GetFileName(csvfile).IndexOf(cmsm) >= 0 Then
                 imax = imaxmsm
                 jmax = jmaxmsm
-            ElseIf Path.GetFileName(csvfile).IndexOf("fld") >= 0 Then
+            ElseIf Path.GetFileName(csvfile).IndexOf(cfld) >= 0 Then
                 imax = imaxfld
                 jmax = jmaxfld
             Else : Exit Sub
