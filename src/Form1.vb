@@ -82,7 +82,7 @@ Public Class Form1
 
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim assytext As String
+        Dim csvPath As String
         ' Sort before building ListBox2 so each output name lands at the same index as its source.
         ListBox1.Sorted = True
 
@@ -90,8 +90,8 @@ Public Class Form1
         Label4.Text = "0" + "/" + ListBox1.Items.Count.ToString
         For i As Integer = 0 To ListBox1.Items.Count - 1
             ' Only the file name's "bin" is replaced, so the CSV goes beside its source.
-            assytext = Path.Combine(Path.GetDirectoryName(ListBox1.Items(i)), Path.GetFileName(ListBox1.Items(i)).Replace(binext, csvext))
-            ListBox2.Items.Insert(i, assytext)
+            csvPath = Path.Combine(Path.GetDirectoryName(ListBox1.Items(i)), Path.GetFileName(ListBox1.Items(i)).Replace(binext, csvext))
+            ListBox2.Items.Insert(i, csvPath)
         Next i
         check_renew = 1
     End Sub
@@ -108,7 +108,7 @@ Public Class Form1
 
         Dim time1 As DateTime = DateTime.Now
         Dim time2 As DateTime = DateTime.Now
-        Dim time_ As TimeSpan
+        Dim elapsed As TimeSpan
 
         ProgressBar1.Minimum = 0
         ' Maximum is one past the file count, so the bar fills only when the end is reached.
@@ -156,12 +156,12 @@ Public Class Form1
         Next
 
         time2 = DateTime.Now
-        time_ = time2 - time1
+        elapsed = time2 - time1
         ListBox1.Enabled = True
         ListBox2.Enabled = True
         ProgressBar1.Value = ProgressBar1.Maximum
         ' Elapsed time is shown as time of day; 90 seconds shows as 00:01:30.
-        Label3.Text = "変換が終了しました。所要時間　" + New DateTime().Add(time_).ToString("HH:mm:ss")
+        Label3.Text = "変換が終了しました。所要時間　" + New DateTime().Add(elapsed).ToString("HH:mm:ss")
         Label3.Update()
 
         ListBox1.Items.Clear()
@@ -174,15 +174,15 @@ Public Class Form1
         Dim bytes() As Byte
         Dim tmp As Single
         Dim rb As Byte()
-        Dim tmp2 As Integer = FreeFile()
+        Dim fileNumber As Integer = FreeFile()
 
         ' Random mode with record length 4 makes each FileGet read one 4-byte Single.
-        FileOpen(tmp2, binfile, OpenMode.Random, , , 4)
+        FileOpen(fileNumber, binfile, OpenMode.Random, , , 4)
         For j As Integer = 1 To jmax
             For i As Integer = 1 To imax
                 ' Record number is 1-based with i varying fastest, so the file holds rows of imax
                 ' values; for example i = 1, j = 2 with imax = 3001 gives record 3002.
-                FileGet(tmp2, tmp, imax * (j - 1) + i)
+                FileGet(fileNumber, tmp, imax * (j - 1) + i)
                 ' The file's values are big-endian, so each one is byte-swapped on a little-endian
                 ' machine before being decoded.
                 If (BitConverter.IsLittleEndian) Then
@@ -192,7 +192,7 @@ Public Class Form1
                 map(i - 1, j - 1) = BitConverter.ToSingle(bytes, 0)
             Next
         Next
-        FileClose(tmp2)
+        FileClose(fileNumber)
 
     End Sub
 
